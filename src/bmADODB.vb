@@ -105,6 +105,11 @@ Module bmADODB
     ''' </summary>
     ''' <remarks></remarks>
     Public gPFlag
+    ''' <summary>
+    ''' Query Flag
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public gQFlag
 
     Public gAPID As String
 
@@ -245,7 +250,7 @@ Module bmADODB
     ''' <remarks></remarks>
     Public Function ConnectADO(ByVal psCntStr As String, ByRef pCnt As ADODB.Connection, Optional ByVal pvTimeOut As Integer = 10)
         ConnectADO = False
-        pCnt = New ADODB.Connection
+        pCnt = New FitsConnection
         Dim vTimeOut As Object = pvTimeOut
 
         Try
@@ -461,7 +466,7 @@ Module bmADODB
     ''' <returns>True = Rights ; False = No Rights</returns>
     ''' <remarks></remarks>
     Public Function ChkRight(ByVal pvGrpID As String, ByVal pvProgID As String) As Boolean
-        Dim vRight$, vRs As ADODB.Recordset
+        Dim vRight As String, vRs As ADODB.Recordset
 
         vRight = ""
         vRs = Nothing
@@ -503,7 +508,7 @@ Module bmADODB
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function SetRight(ByVal psProgID As String, ByVal psRetMsg As String, Optional ByVal pForm As System.Windows.Forms.Form = Nothing) As Boolean
-        Dim vRight$, vRs As ADODB.Recordset
+        Dim vRight As String, vRs As ADODB.Recordset
         Dim gGrpAUR As GrpUserRight
         Dim vCntStr
         Dim APID As String
