@@ -375,10 +375,10 @@ L1:
 
         Select Case gQuotDateChar
             Case "TO_DATE"
-                L_sDate = Format(psDate, "yyyy/MM/dd HH:mm:ss")
+                L_sDate = Format(CVDate(psDate), "yyyy/MM/dd HH:mm:ss")
                 QuotDate = "TO_DATE('" & L_sDate & "','yyyy/mm/dd hh24:M:SS')"
             Case Else
-                L_sDate = Format(psDate, "yyyy/MM/dd HH:mm:ss")
+                L_sDate = Format(CVDate(psDate), "yyyy/MM/dd HH:mm:ss")
                 QuotDate = gQuotDateChar & L_sDate & gQuotDateChar
         End Select
 

@@ -331,6 +331,7 @@ ERR1:
 
         ' cmdSave and cmdSelectImage later edit the MENUITEM held in this tag.
         Me.tabItemData.Tag = item
+        Me.tabMenuType.Tag = [type]
 
         Me.lblItemName2.Text = item.ItemName
 
@@ -796,7 +797,7 @@ ERR1:
         End If
         If Me.txtImageDir.Text <> "" Then
             If DirExists(Me.txtImageDir.Text) AndAlso Me.txtItemCode.Text <> "" Then
-                imgFile = AddBackslash(Me.txtImageDir.Text, "\") & Me.txtItemCode.Text & ".jpg"
+                imgFile = AddBackslash(Me.txtImageDir.Text, IO.Path.DirectorySeparatorChar) & Me.txtItemCode.Text & ".jpg"
                 If FileExists(imgFile) Then
                     Me.picImage.Image = Image.FromFile(imgFile)
                 Else
@@ -848,7 +849,7 @@ ERR1:
             b = New Bitmap(i, ws, hs)
             ' The file is named from the code box on this tab, trimmed, with a .jpg extension. It
             ' keeps the source's RawFormat, which the dialog filter limits to .jpg files.
-            outFile = AddBackslash(Me.txtImageDir.Text, "\") & Trim(Me.txtItemCode2.Text) & ".jpg"
+            outFile = AddBackslash(Me.txtImageDir.Text, IO.Path.DirectorySeparatorChar) & Trim(Me.txtItemCode2.Text) & ".jpg"
             ' Any earlier photo for this code is removed before the new one is written.
             If IO.File.Exists(outFile) Then
                 IO.File.Delete(outFile)
