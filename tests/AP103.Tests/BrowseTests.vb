@@ -35,7 +35,7 @@ Public Class BrowseTests
             f.btnPrevPage.PerformClick()
             Assert.Equal("炒飯", dishes(0).Text)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 
@@ -55,7 +55,7 @@ Public Class BrowseTests
             Assert.False(f.btnNextPage.Visible)
             Assert.False(f.btnPrevPage.Visible)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 
@@ -106,7 +106,7 @@ Public Class BrowseTests
             Assert.Equal("炒飯", f.lblItemName2.Text)
             Assert.Equal("R01", f.txtItemCode.Text)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 
@@ -122,7 +122,40 @@ Public Class BrowseTests
             Dim total As String = Format(CInt(My.Computer.Info.TotalPhysicalMemory / 1024), "#,##0")
             Assert.StartsWith("總記憶體: " & total & "K,可用量:", f.lblMsg.Text)
         Finally
-            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+End Class
+
+Public Class ExitTests
+    Private Shared Function Run(ByVal file As String, ByVal args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return output.Trim
+    End Function
+
+    <Fact>
+    Public Sub ExitEndsTheProgram()
+        Dim cnt As ADODB.Connection = Reset()
+        AddType(cnt, 1, "湯類")
+        Prepare()
+        Dim before As String() = Run("xdotool", "search --onlyvisible --name ^Menu").Split(ControlChars.Lf)
+        Dim app As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(fmAP103).Assembly.Location & """") With {.UseShellExecute = False, .WorkingDirectory = WorkDir})
+        Try
+            Dim window As String = ""
+            For i As Integer = 1 To 120
+                window = Run("xdotool", "search --onlyvisible --name ^Menu").Split(ControlChars.Lf).Except(before).FirstOrDefault
+                If window <> "" Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Assert.NotEqual("", window)
+            Assert.False(app.HasExited)
+            ' 結束 (cmdExit) sits at (906, 5), 94 x 31, on the bottom panel from y 682
+            Run("xdotool", "mousemove --window " & window & " 953 702 click 1")
+            Assert.True(app.WaitForExit(30000))
+        Finally
+            If Not app.HasExited Then app.Kill()
         End Try
     End Sub
 End Class

@@ -28,11 +28,11 @@ Public Class PictureTests
         AnswerDialog(dir)
         f.cmdSelectDir.PerformClick()
         Assert.Equal(dir, f.txtImageDir.Text)
-        f.Close()
+        f.Dispose()
 
         f = StartForm()
         Assert.Equal(dir, f.txtImageDir.Text)
-        f.Close()
+        f.Dispose()
     End Sub
 
     <Theory>
@@ -62,7 +62,7 @@ Public Class PictureTests
             Assert.False(okShown)
             Assert.Equal(before, Directory.GetFiles(Path.Combine(WorkDir, "img")).Length)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 
@@ -98,7 +98,7 @@ Public Class PictureTests
             Assert.Equal("C02", Scalar("SELECT ItemCode FROM MENUITEM WHERE RNo = ?", CInt(m.RNo)))
             Assert.Equal(1280, f.picImage.Image.Width)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 End Class

@@ -16,7 +16,7 @@ Public Class StartTests
             Assert.Equal({"湯類", "麵類", "本店"}, Texts(f.plMenuType))
             Assert.Equal({"", "紫菜湯"}, Texts(f.plMenuItem).Take(2))
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 
@@ -32,7 +32,7 @@ Public Class StartTests
             Assert.Equal(Color.FromArgb(&HFF, &H80, &H80).ToArgb, f.plMenuType.Controls(0).BackColor.ToArgb)
             Assert.Equal(Color.PaleGreen, f.plMenuType.Controls(1).BackColor)
         Finally
-            f.Close()
+            f.Dispose()
         End Try
     End Sub
 End Class

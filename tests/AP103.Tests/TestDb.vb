@@ -49,10 +49,10 @@ Friend Module TestDb
     End Function
 
     ''' <summary>
-    ''' Starts fmAP103 from a folder holding AP7.ini, with the settings that the main menu
-    ''' records (a Release build); a Debug build connects with AP7.ini's GCNT instead.
+    ''' Makes the folder AP103 starts from, holding AP7.ini, and records the settings that the
+    ''' main menu records (a Release build reads them); a Debug build reads AP7.ini's GCNT instead.
     ''' </summary>
-    Public Function StartForm(Optional ByVal iniLines As String = "ImgWidth=640") As fmAP103
+    Public Sub Prepare(Optional ByVal iniLines As String = "ImgWidth=640")
         Directory.CreateDirectory(WorkDir)
         Directory.SetCurrentDirectory(WorkDir)
 #If DEBUG Then
@@ -63,6 +63,13 @@ Friend Module TestDb
 #End If
         SaveSetting("SYS", "ID", "APID", "AP103TEST")
         File.WriteAllText(Path.Combine(WorkDir, "AP7.ini"), "[PARAM]" & vbLf & iniLines & vbLf)
+    End Sub
+
+    ''' <summary>
+    ''' Starts fmAP103 as the program starts it, from the folder that Prepare makes.
+    ''' </summary>
+    Public Function StartForm(Optional ByVal iniLines As String = "ImgWidth=640") As fmAP103
+        Prepare(iniLines)
         Dim f As New fmAP103
         f.Show()
         Application.DoEvents()
