@@ -27,10 +27,16 @@ Public Class SaveTests
         Dim cnt As ADODB.Connection = Reset()
         AddType(cnt, 1, "湯類")
         Dim m As MENUITEM = AddDish(cnt, 1, 1, "紫菜湯", "S01")
+        Dim dir As String = IO.Path.Combine(WorkDir, "img")
+        IO.Directory.CreateDirectory(dir)
+        Using b As New Bitmap(40, 30)
+            b.Save(IO.Path.Combine(dir, "S01.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
 
         Dim f As fmAP103 = StartForm()
         Try
             CType(f.plMenuItem.Controls(0), Button).PerformClick()
+            f.txtImageDir.Text = dir
             f.tabItemData.TabVisible = True
             f.tabLeft.SelectedTab = f.tabItemData
             f.txtItemName.Text = "蛋花湯"
@@ -42,6 +48,7 @@ Public Class SaveTests
             Assert.NotEqual("", saved.UpdDate)
             Assert.Equal("蛋花湯", f.plMenuItem.Controls(0).Text)
             Assert.Equal("蛋花湯", f.lblItemName2.Text)
+            Assert.Equal(40, f.picImage.Image.Width)
         Finally
             f.Dispose()
         End Try
