@@ -1,10 +1,4 @@
 Public Class BrowseTests
-    Private Shared Function Click(ByVal f As fmAP103, ByVal panel As Panel, ByVal index As Integer) As fmAP103
-        CType(panel.Controls(index), Button).PerformClick()
-        Application.DoEvents()
-        Return f
-    End Function
-
     <Fact>
     Public Sub ATypeShowsItsDishesByItemNoAndPagesBy30()
         Dim cnt As ADODB.Connection = Reset()
@@ -17,7 +11,7 @@ Public Class BrowseTests
 
         Dim f As fmAP103 = StartForm()
         Try
-            Click(f, f.plMenuType, 1)
+            Click(f.plMenuType, 1)
             Dim dishes As Button() = f.plMenuItem.Controls.OfType(Of Button).ToArray
             Assert.Equal({"炒飯", "", "燴飯"}, dishes.Take(3).Select(Function(b) b.Text))
             Assert.Equal("第30", dishes(29).Text)
@@ -50,7 +44,7 @@ Public Class BrowseTests
         Dim f As fmAP103 = StartForm()
         Try
             Assert.False(f.btnNextPage.Visible)
-            Click(f, f.plMenuType, 1)
+            Click(f.plMenuType, 1)
             Assert.All(f.plMenuItem.Controls.OfType(Of Button), Sub(b) Assert.Equal("", b.Text))
             Assert.False(f.btnNextPage.Visible)
             Assert.False(f.btnPrevPage.Visible)
@@ -72,18 +66,13 @@ Public Class BrowseTests
         m.Price2 = 150.5D
         Assert.True(m.Update(cnt))
         AddDish(cnt, 2, 1, "炒飯", "R01")
-        Dim dir As String = IO.Path.Combine(WorkDir, "img")
-        IO.Directory.CreateDirectory(dir)
-        Using b As New Bitmap(40, 30)
-            b.Save(IO.Path.Combine(dir, "S01.jpg"), Imaging.ImageFormat.Jpeg)
-        End Using
+        Dim dir As String = WriteJpeg(IO.Path.Combine(WorkDir, "img", "S01.jpg"), 40, 30)
 
         Dim f As fmAP103 = StartForm()
         Try
-            f.tabItemData.TabVisible = True
-            f.tabLeft.SelectedTab = f.tabItemData
+            ShowDataTab(f)
             f.txtImageDir.Text = dir
-            Click(f, f.plMenuItem, 0)
+            Click(f.plMenuItem, 0)
             Assert.Equal("紫菜湯", f.lblItemName2.Text)
             Assert.Equal("S01", f.txtItemCode2.Text)
             Assert.Equal("120", f.txtPrice1.Text)
@@ -94,15 +83,15 @@ Public Class BrowseTests
             Assert.Equal(40, f.picImage.Image.Width)
 
             ' A dish without a picture file clears it; its type's empty captions show the default
-            Click(f, f.plMenuType, 1)
-            Click(f, f.plMenuItem, 0)
+            Click(f.plMenuType, 1)
+            Click(f.plMenuItem, 0)
             Assert.Equal("炒飯", f.lblItemName2.Text)
             Assert.Equal("單價", f.lblPrice1.Text)
             Assert.False(f.txtPrice2.Visible)
             Assert.Null(f.picImage.Image)
 
             ' An empty button changes nothing
-            Click(f, f.plMenuItem, 5)
+            Click(f.plMenuItem, 5)
             Assert.Equal("炒飯", f.lblItemName2.Text)
             Assert.Equal("R01", f.txtItemCode.Text)
         Finally

@@ -48,7 +48,7 @@ Public Class PictureTests
 
         Dim f As fmAP103 = StartForm()
         Try
-            CType(f.plMenuItem.Controls(0), Button).PerformClick()
+            Click(f.plMenuItem, 0)
             f.txtImageDir.Text = If(dirName = "", "", Path.Combine(WorkDir, dirName))
             Dim shown As String = Nothing, okShown As Boolean = True
             Answer(Sub(d)
@@ -73,20 +73,14 @@ Public Class PictureTests
         Dim cnt As ADODB.Connection = Reset()
         AddType(cnt, 1, "湯類")
         Dim m As MENUITEM = AddDish(cnt, 1, 1, "紫菜湯", "C01")
-        Dim dir As String = Path.Combine(WorkDir, "img")
-        Directory.CreateDirectory(dir)
         Dim source As String = Path.Combine(WorkDir, "source.jpg")
-        Using b As New Bitmap(1280, 960)
-            b.Save(source, Imaging.ImageFormat.Jpeg)
-        End Using
-        Using b As New Bitmap(10, 10)
-            b.Save(Path.Combine(dir, "C02.jpg"), Imaging.ImageFormat.Jpeg)
-        End Using
+        WriteJpeg(source, 1280, 960)
+        Dim dir As String = WriteJpeg(Path.Combine(WorkDir, "img", "C02.jpg"), 10, 10)
 
         Dim f As fmAP103 = StartForm(ini)
         Try
             f.txtImageDir.Text = dir
-            CType(f.plMenuItem.Controls(0), Button).PerformClick()
+            Click(f.plMenuItem, 0)
             f.txtItemCode2.Text = "C02"
             AnswerDialog(source)
             f.cmdSelectImage.PerformClick()

@@ -27,18 +27,13 @@ Public Class SaveTests
         Dim cnt As ADODB.Connection = Reset()
         AddType(cnt, 1, "湯類")
         Dim m As MENUITEM = AddDish(cnt, 1, 1, "紫菜湯", "S01")
-        Dim dir As String = IO.Path.Combine(WorkDir, "img")
-        IO.Directory.CreateDirectory(dir)
-        Using b As New Bitmap(40, 30)
-            b.Save(IO.Path.Combine(dir, "S01.jpg"), Imaging.ImageFormat.Jpeg)
-        End Using
+        Dim dir As String = WriteJpeg(IO.Path.Combine(WorkDir, "img", "S01.jpg"), 40, 30)
 
         Dim f As fmAP103 = StartForm()
         Try
-            CType(f.plMenuItem.Controls(0), Button).PerformClick()
+            Click(f.plMenuItem, 0)
             f.txtImageDir.Text = dir
-            f.tabItemData.TabVisible = True
-            f.tabLeft.SelectedTab = f.tabItemData
+            ShowDataTab(f)
             f.txtItemName.Text = "蛋花湯"
             f.txtPrice1.Text = "130"
             f.cmdSave.PerformClick()

@@ -77,6 +77,33 @@ Friend Module TestDb
     End Function
 
     ''' <summary>
+    ''' Clicks a button of a panel, as a user does.
+    ''' </summary>
+    Public Sub Click(ByVal panel As Panel, ByVal index As Integer)
+        CType(panel.Controls(index), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Puts back the data tab, which initForm hides, and selects it.
+    ''' </summary>
+    Public Sub ShowDataTab(ByVal f As fmAP103)
+        f.tabItemData.TabVisible = True
+        f.tabLeft.SelectedTab = f.tabItemData
+    End Sub
+
+    ''' <summary>
+    ''' Writes a JPEG of the given size; returns its folder.
+    ''' </summary>
+    Public Function WriteJpeg(ByVal file As String, ByVal width As Integer, ByVal height As Integer) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Using b As New Bitmap(width, height)
+            b.Save(file, Imaging.ImageFormat.Jpeg)
+        End Using
+        Return Path.GetDirectoryName(file)
+    End Function
+
+    ''' <summary>
     ''' The texts of the visible buttons of a panel, in order.
     ''' </summary>
     Public Function Texts(ByVal panel As Panel) As String()
