@@ -63,7 +63,8 @@ End Namespace
 Namespace C1.Win.C1Sizer
 
     ''' <summary>
-    ''' SetAutoResize(form, True) scales the form's controls with its client size on resize.
+    ''' SetAutoResize(form, True) scales the form's controls, and their fonts, with its client size
+    ''' on resize.
     ''' </summary>
     Public Class C1SizerLight
         Inherits Component
@@ -73,6 +74,7 @@ Namespace C1.Win.C1Sizer
         Private mAuto As Boolean
         Private mSize As Size
         Private mBounds As New Dictionary(Of Control, Rectangle)
+        Private mFonts As New Dictionary(Of Control, Font)
 
         Public Sub New(ByVal container As IContainer)
             container.Add(Me)
@@ -93,12 +95,14 @@ Namespace C1.Win.C1Sizer
         Private Sub Capture()
             mSize = mForm.ClientSize
             mBounds.Clear()
+            mFonts.Clear()
             Add(mForm)
         End Sub
 
         Private Sub Add(ByVal parent As Control)
             For Each c As Control In parent.Controls
                 mBounds(c) = c.Bounds
+                mFonts(c) = c.Font
                 Add(c)
             Next
         End Sub
@@ -109,7 +113,9 @@ Namespace C1.Win.C1Sizer
             Dim fy As Double = mForm.ClientSize.Height / mSize.Height
             For Each kv As KeyValuePair(Of Control, Rectangle) In mBounds
                 Dim r As Rectangle = kv.Value
+                Dim f As Font = mFonts(kv.Key)
                 kv.Key.Bounds = New Rectangle(CInt(r.X * fx), CInt(r.Y * fy), CInt(r.Width * fx), CInt(r.Height * fy))
+                kv.Key.Font = New Font(f.FontFamily, CSng(f.Size * Math.Min(fx, fy)), f.Style, f.Unit)
             Next
         End Sub
 
