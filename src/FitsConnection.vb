@@ -25,4 +25,15 @@ Public Class FitsConnection
     Public Function DelByRNo(ByVal psTableName As String, ByVal psRNo As String) As Boolean
         Return DeleteByRNo(psTableName, psRNo, Me)
     End Function
+
+    ''' <summary>
+    ''' Whether the table is in this connection's database (bmADODB.LoadTextToDB)
+    ''' </summary>
+    Public Function TableExists(ByVal psTableName As String) As Boolean
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = Me
+        cmd.CommandText = "Select * From information_schema.tables Where upper(table_name) = upper(?)"
+        cmd.Parameters.Append(New ADODB.Parameter With {.Value = psTableName})
+        Return Not cmd.Execute.EOF
+    End Function
 End Class

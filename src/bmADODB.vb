@@ -264,6 +264,13 @@ Module bmADODB
         End Try
     End Function
 
+    ''' <summary>
+    ''' The connection string with its password hidden, for messages
+    ''' </summary>
+    Private Function HidePwd(ByVal psCntStr As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(psCntStr, "(?i)Password=[^;]*", "Password=***")
+    End Function
+
 #End Region
 
 #Region "InitAPP"
@@ -279,7 +286,7 @@ Module bmADODB
         If CheckDebugMode() = True Then
             gDS = getIni(gINIFile, "PARAM", "GCNT")
             If ConnectADO(gDS, gCnt) = False Then
-                MsgBox(_T("連線失敗!", "") & vbCrLf & gDS)
+                MsgBox(_T("連線失敗!", "") & vbCrLf & HidePwd(gDS))
                 End
             End If
             Call SetDBType()
@@ -323,7 +330,7 @@ Module bmADODB
         End If
 
         If ConnectADO(gDS, gCnt) = False Then
-            MSG0 = _T("連線失敗!", "") & vbCrLf & gDS & vbCrLf
+            MSG0 = _T("連線失敗!", "") & vbCrLf & HidePwd(gDS) & vbCrLf
             MsgBox(MSG0, MsgBoxStyle.Critical)
             End
         Else
@@ -355,7 +362,7 @@ Module bmADODB
         End If
 
         If ConnectADO(gDS, gCnt) = False Then
-            MSG0 = _T("連線失敗!", "") & vbCrLf & gDS & vbCrLf & _T("請檢查GCNT設定:", "") & gINIFile
+            MSG0 = _T("連線失敗!", "") & vbCrLf & HidePwd(gDS) & vbCrLf & _T("請檢查GCNT設定:", "") & gINIFile
             MsgBox(MSG0)
             InitINIgCNT = False
 
@@ -485,6 +492,8 @@ Module bmADODB
 
         Catch ex As Exception
             WriteErr(ex, "ADODB.ChkRight")
+            ChkRight = False
+            Exit Function
         End Try
 
         If vRs.EOF Then
@@ -507,7 +516,7 @@ Module bmADODB
     ''' <param name="psProgID"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function SetRight(ByVal psProgID As String, ByVal psRetMsg As String, Optional ByVal pForm As System.Windows.Forms.Form = Nothing) As Boolean
+    Public Function SetRight(ByVal psProgID As String, ByRef psRetMsg As String, Optional ByVal pForm As System.Windows.Forms.Form = Nothing) As Boolean
         Dim vRight As String, vRs As ADODB.Recordset
         Dim gGrpAUR As GrpUserRight
         Dim vCntStr
@@ -526,7 +535,7 @@ Module bmADODB
 
         psRetMsg = ""
         If ConnectADO(gIDMENUCNTSTR, gCnt) = False Then
-            psRetMsg = IDMsg("Connect_IDMENU_Fail") & vbCrLf & gIDMENUCNTSTR
+            psRetMsg = IDMsg("Connect_IDMENU_Fail") & vbCrLf & HidePwd(gIDMENUCNTSTR)
             MsgBox(psRetMsg, MsgBoxStyle.Critical)
             Exit Function
         End If
@@ -622,6 +631,7 @@ Module bmADODB
             End If
         Catch ex As Exception
             WriteErr(ex, "ADODB.getCodeDscp")
+            Return False
         End Try
 
         If rst.EOF Then
@@ -670,6 +680,8 @@ Module bmADODB
 
         Catch ex As Exception
             WriteErr(ex, "bmADODB.GetParamValue")
+            psParamValue = ""
+            Return False
         End Try
 
         If rst.EOF Then
@@ -837,7 +849,7 @@ Module bmADODB
             piNoNext = Val(vRst.Fields("pnonext").Value & "")
             psNoStr = vRst.Fields("pnonextstr").Value & ""
 
-          Case "MS_SQL"
+          Case "MS_SQL", "SQL_DB"
             If Not getNoNext(psNoCode, psNoBy, piNoNext, psNoStr, pCnt) Then
                 vMsg = _T("編號程序錯誤", "") & "-NoCode:" & psNoCode & "/NoBy:" & psNoBy
                 WriteAPLog(My.Application.Info.AssemblyName, _
@@ -847,6 +859,8 @@ Module bmADODB
                 Debug.Print(piNoNext)
             End If
 
+          Case Else
+            Return False
         End Select
 
         Return True
@@ -932,6 +946,8 @@ Module bmADODB
         Try
             rstNo.Update()
         Catch ex As Exception
+            rstNo.CancelUpdate()
+            rstNo.Close()
             Return False
         End Try
 
@@ -987,35 +1003,38 @@ Module bmADODB
         Dim sql As String = "", lin As String
         Dim number As Integer, sqlcmd As String
 
-        Do Until fl.EndOfStream
-            lin = fl.ReadLine
-            If Strings.Left(lin.ToUpper, 9) = "TABLECSV_" Then
-                tbName = Mid(lin, 10)
-                sql = ""
-            ElseIf sql = "" AndAlso tbName <> "" Then   'get fields
-                sql = lin
-                If pbClearData Then
-                    sqlcmd = "delete from " & tbName
-                    pCnt.Execute(sqlcmd)
-                End If
-
-            ElseIf tbName = "" Then     'cannot get table name
-
-            Else
-                If CObj(pCnt).TableExists(tbName) = False Then
-                    tbName = ""
-                Else    'insert sql, get sql string
-                    sqlcmd = "insert into " & tbName & " (" & sql & ") values (" & lin & ")"
-                    pCnt.Execute(sqlcmd, number)
-                    If number <= 0 Then
-                        Call fl.Close()
-                        Return False
+        Try
+            Do Until fl.EndOfStream
+                lin = fl.ReadLine
+                If Strings.Left(lin.ToUpper, 9) = "TABLECSV_" Then
+                    tbName = Mid(lin, 10)
+                    sql = ""
+                ElseIf sql = "" AndAlso tbName <> "" Then   'get fields
+                    sql = lin
+                    If pbClearData Then
+                        sqlcmd = "delete from " & tbName
+                        pCnt.Execute(sqlcmd)
                     End If
-                End If
 
-            End If
-        Loop
-        Call fl.Close()
+                ElseIf tbName = "" Then     'cannot get table name
+
+                Else
+                    If CObj(pCnt).TableExists(tbName) = False Then
+                        tbName = ""
+                    Else    'insert sql, get sql string
+                        sqlcmd = "insert into " & tbName & " (" & sql & ") values (" & lin & ")"
+                        pCnt.Execute(sqlcmd, number)
+                        If number <= 0 Then
+                            Call fl.Close()
+                            Return False
+                        End If
+                    End If
+
+                End If
+            Loop
+        Finally
+            Call fl.Close()
+        End Try
 
         Return True
     End Function
@@ -1163,6 +1182,8 @@ Module bmADODB
             End While
         Catch ex As Exception
             WriteErr(ex, "WriteToText", _T("寫入檔案錯誤", "") & ":" & psFile)
+            oRW.Close()
+            Return False
         End Try
 
         oRW.Close()
@@ -1251,6 +1272,8 @@ Module bmADODB
             oRW.Close()
         Catch ex As Exception
             WriteErr(ex, "WriteToCSV", _T("寫入檔案錯誤", "") & ":" & psFileName)
+            oRW.Close()
+            Return False
         End Try
 
         WriteToCSV = True

@@ -38,7 +38,9 @@ Module bmBase
     Public Function LoadImageFromFile(ByVal psFileName As String) As Image
         On Error GoTo L1
         Dim L_FS As New FileStream(psFileName, FileMode.Open, FileAccess.Read)
-        LoadImageFromFile = Image.FromStream(L_FS)
+        Dim L_MS As New MemoryStream
+        L_FS.CopyTo(L_MS)
+        LoadImageFromFile = Image.FromStream(L_MS)
         L_FS.Close()
         Exit Function
 L1:
@@ -116,6 +118,7 @@ L1:
         gCorpName = getIni("PARAM", "CorpName")
 
         gLogoFile = getIni("PARAM", "LogoFile")
+        If gLogoFile = "" Then gLogoFile = "Logo.bmp"
 
         gCalendar = getIni("PARAM", "Calendar")
         If gCalendar = "" Then gCalendar = "yyyy-MM-dd"
@@ -286,7 +289,10 @@ L1:
         Else
             ReDim Preserve L_zBytes(piLen - 1)
             L_tBytes = Encoding.Convert(Encoding.Default, Encoding.Unicode, L_zBytes)
-            Return Encoding.Unicode.GetString(L_tBytes)
+            L_sTmp = Encoding.Unicode.GetString(L_tBytes)
+            '切在雙位元字中間時，去掉半個字再補足長度
+            If Left(psText, Len(L_sTmp)) <> L_sTmp Then Return FixLenString(Left(L_sTmp, Len(L_sTmp) - 1), piLen, pbRight, psChar)
+            Return L_sTmp
         End If
     End Function
 
@@ -376,7 +382,7 @@ L1:
         Select Case gQuotDateChar
             Case "TO_DATE"
                 L_sDate = Format(CVDate(psDate), "yyyy/MM/dd HH:mm:ss")
-                QuotDate = "TO_DATE('" & L_sDate & "','yyyy/mm/dd hh24:M:SS')"
+                QuotDate = "TO_DATE('" & L_sDate & "','yyyy/mm/dd hh24:mi:ss')"
             Case Else
                 L_sDate = Format(CVDate(psDate), "yyyy/MM/dd HH:mm:ss")
                 QuotDate = gQuotDateChar & L_sDate & gQuotDateChar
@@ -430,7 +436,7 @@ L1:
         L_sMon = Format(pDate.Month(), "00")
         L_sDay = Format(pDate.Day(), "00")
 
-        Select Case psDispFmt
+        Select Case UCase(psDispFmt)
             Case "CCCMMDD"
                 L_sYear = Format(pDate.Year() - 1911, "000")
                 DateDisp = L_sYear & L_sMon & L_sDay
@@ -465,7 +471,7 @@ L1:
         Dim L_sDay As String
         Dim L_sYear As String
 
-        Select Case gCalendar
+        Select Case UCase(gCalendar)
             Case "CCCMMDD"
                 L_sYear = Val(Mid(psDate, 1, 3)) + 1911
                 L_sMon = Mid(psDate, 4, 2)
@@ -490,7 +496,7 @@ L1:
                 L_sYear = Val(Mid(psDate, 1, 2)) + 2011
                 L_sMon = Mid(psDate, 4, 2)
                 L_sDay = Mid(psDate, 7, 2)
-            Case "YYYY/MM/DD"
+            Case "YYYY/MM/DD", "YYYY-MM-DD"
                 L_sYear = Mid(psDate, 1, 4)
                 L_sMon = Mid(psDate, 6, 2)
                 L_sDay = Mid(psDate, 9, 2)
@@ -540,7 +546,7 @@ L1:
 
         L_sResult = ""
         For L_iRec = 0 To pByteArray.Length() - 1
-            If L_iRec = piLineLen Then
+            If piLineLen > 0 AndAlso L_iRec > 0 AndAlso L_iRec Mod piLineLen = 0 Then
                 L_sResult = L_sResult & vbCrLf
             End If
             L_sTmp = Hex(pByteArray(L_iRec))
@@ -774,7 +780,7 @@ L1:
             L_sHex = Left(L_sTail, 4)
             L_sTail = Mid(L_sTail, 5)
 
-            L_sResult = L_sResult & Chr("&H" + L_sHex)
+            L_sResult = L_sResult & Chr("&H" + Right(L_sHex, 2) + Left(L_sHex, 2))
         Loop
 
         DecryptPWD = Encrypt(L_sResult)
@@ -843,7 +849,7 @@ L1:
 
         Next
 
-        If L_iTot Mod 10 <> 0 Then
+        If L_iTot Mod 10 <> 0 And Not (Mid(psBNo, 7, 1) = "7" And (L_iTot + 1) Mod 10 = 0) Then
             CheckBNo = False
         Else
             CheckBNo = True

@@ -198,6 +198,12 @@ Public Class Recordset
     Public Sub Update()
         Throw New NotSupportedException("ADODB stand-in: a Recordset is read-only; Update is not supported.")
     End Sub
+
+    ''' <summary>
+    ''' Drops the pending edits: a read-only Recordset has none.
+    ''' </summary>
+    Public Sub CancelUpdate()
+    End Sub
 End Class
 
 Public Class Fields
