@@ -48,6 +48,7 @@ Public Class MENUTYPE
                 ' Appending "" turns a Null value into an empty string.
                 Me!RNO = lrsT(0).Value & ""
             End If
+            lrsT.Close()
 
             Return True
         Catch ex As Exception

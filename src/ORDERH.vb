@@ -200,6 +200,7 @@ Public Class ORDERH
             Else
                 Me("RNO") = prs.Fields(0).Value & ""
             End If
+            prs.Close()
             Return True
         Catch ex As Exception
             WriteErr(ex, lsSql)

@@ -123,7 +123,7 @@ Public MustInherit Class RecordBase
     ''' </summary>
     Public ReadOnly Property FileDate() As String
         Get
-            Return Item("CorpBNo")
+            Return Item("FileDate")
         End Get
     End Property
 

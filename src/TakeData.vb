@@ -76,6 +76,7 @@ Public Class MENUITEM
             Else
                 Me("RNO") = mRs.Fields(0).Value & ""
             End If
+            mRs.Close()
 
 
             Return True
@@ -418,6 +419,7 @@ Public Class MENUNOTE
             Else
                 Me("RNO") = mRs.Fields(0).Value & ""
             End If
+            mRs.Close()
 
             Return True
 

@@ -841,6 +841,7 @@ ERR1:
             Dim i As Image, ws As Integer, hs As Integer, b As Bitmap, outFile As String, imgFormat As System.Drawing.Imaging.ImageFormat
             Dim mi As MENUITEM
             i = LoadImageFromFile(imageFile)
+            If Me.picImage.Image IsNot Nothing Then Me.picImage.Image.Dispose()
             Me.picImage.Image = i
             imgFormat = i.RawFormat
             ws = miImgWidth
@@ -855,6 +856,7 @@ ERR1:
                 IO.File.Delete(outFile)
             End If
             b.Save(outFile, imgFormat)
+            b.Dispose()
 
             mi = TryCast(Me.tabItemData.Tag, MENUITEM)
             ' If the code was changed on this tab, it is written back to the dish so the stored
@@ -863,6 +865,7 @@ ERR1:
                 mi.ItemCode = Me.txtItemCode2.Text
                 If mi.Update(Me.mCnt) Then
                 Else
+                    fmMsg.ShowMsg(_T("菜式代碼存檔失敗", ""), "", False)
                 End If
             End If
 

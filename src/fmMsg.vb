@@ -92,8 +92,8 @@ Public Class fmMsg
     Private Sub fmMsg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Any error while setting the captions is skipped so loading continues.
         On Error Resume Next
-        cmdOK.Text = _T("確定", "")
-        cmdExit.Text = _T("離開", "")
+        cmdOK.Text = _T(cmdOK.Text, "")
+        cmdExit.Text = _T(cmdExit.Text, "")
     End Sub
 
 End Class
