@@ -136,7 +136,7 @@ Public Class SaveTests
     Public Sub ARecordReadsNumbersDatesAndNullsAsText()
         Dim cnt As ADODB.Connection = Connect(True)
         Dim r As New MENUITEM(cnt.Execute("SELECT 120.00::numeric AS Price1, 7 AS ItemNo, timestamp '2026-12-15 10:11:12' AS FileDate, NULL::text AS ItemName"))
-        Assert.Equal({"120", "7", "2026-12-15 10:11:12", ""}, {r("price1"), r("ItemNo"), r("FileDate"), r.ItemName})
+        Assert.Equal({"120", "7", "2026-12-15 10:11:12", ""}, {r("price1"), r("ItemNo"), r.FileDate, r.ItemName})
         Assert.Equal(RecordStatus.Original, r.Status)
     End Sub
 
@@ -178,7 +178,7 @@ Public Class SaveTests
             Assert.Equal("'2026/12/15 10:11:12'", QuotDate("2026-12-15 10:11:12"))
             Assert.Equal("NULL", QuotDate("not a date"))
             gQuotDateChar = "TO_DATE"
-            Assert.Equal("TO_DATE('2026/12/15 00:00:00','yyyy/mm/dd hh24:M:SS')", QuotDate("2026-12-15"))
+            Assert.Equal("TO_DATE('2026/12/15 00:00:00','yyyy/mm/dd hh24:mi:ss')", QuotDate("2026-12-15"))
         Finally
             gQuotDateChar = keep
         End Try
