@@ -129,12 +129,13 @@ Public Class ExitTests
         Dim cnt As ADODB.Connection = Reset()
         AddType(cnt, 1, "湯類")
         Prepare()
-        Dim before As String() = Run("xdotool", "search --onlyvisible --name ^Menu").Split(ControlChars.Lf)
+        ' Only top-level windows: the title label lblTitle is an X window with the same name
+        Dim before As String() = Run("xdotool", "search --maxdepth 1 --onlyvisible --name ^Menu").Split(ControlChars.Lf)
         Dim app As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(fmAP103).Assembly.Location & """") With {.UseShellExecute = False, .WorkingDirectory = WorkDir})
         Try
             Dim window As String = ""
             For i As Integer = 1 To 120
-                window = Run("xdotool", "search --onlyvisible --name ^Menu").Split(ControlChars.Lf).Except(before).FirstOrDefault
+                window = Run("xdotool", "search --maxdepth 1 --onlyvisible --name ^Menu").Split(ControlChars.Lf).Except(before).FirstOrDefault
                 If window <> "" Then Exit For
                 Threading.Thread.Sleep(500)
             Next
