@@ -207,10 +207,10 @@ ERR1:
         On Error GoTo ERR1
         Dim rs As ADODB.Recordset
 
-        ' Page p covers ItemNo (p-1)*30+1 to p*30. For page 2, x2 = 31 and x3 = 60, and ItemNo 31
-        ' lands on button 0 while ItemNo 60 lands on button 29.
-        Dim x2 As Integer = (piPage - 1) * ItemMax + 1
-        Dim x3 As Integer = piPage * ItemMax
+        ' Page p covers ItemNo (p-1)*30+1 to p*30. On page 2, ItemNo 31 lands on button 0 while ItemNo
+        ' 60 lands on button 29.
+        Dim firstItemNo As Integer = (piPage - 1) * ItemMax + 1
+        Dim lastItemNo As Integer = piPage * ItemMax
 
         vSQL = "SELECT RNo, ItemNo, ItemName, Remark,ItemCode, ImgFile" &
                 " FROM MENUITEM"
@@ -218,10 +218,10 @@ ERR1:
         vSQL = vSQL & " WHERE TypeNo = " & psTypeNo
         vSQL = vSQL & "   AND ItemNo < 900  "
 
-        vSQL = vSQL & "   AND ItemNo >= " & x2
-        ' The query reads one extra page, up to x3+30, so that any row past x3 shows that a next
-        ' page exists. Items that sit only beyond that range do not turn on Next.
-        vSQL = vSQL & "   AND ItemNo <= " & (x3 + ItemMax)
+        vSQL = vSQL & "   AND ItemNo >= " & firstItemNo
+        ' The query reads one extra page, up to lastItemNo+30, so that any row past lastItemNo shows
+        ' that a next page exists. Items that sit only beyond that range do not turn on Next.
+        vSQL = vSQL & "   AND ItemNo <= " & (lastItemNo + ItemMax)
 
         vSQL = vSQL & " ORDER BY ItemNo"
 
@@ -244,34 +244,34 @@ ERR1:
             Me.btnPrevPage.Tag = piPage - 1
         End If
 
-        Dim x1 As Integer = 0, sItemCode As String = "", ximg As String = ""
+        Dim buttonIndex As Integer = 0, sItemCode As String = "", sImgFile As String = ""
 
         Do While Not rs.EOF
             Dim itemno As Integer = Val(rs.Fields("ItemNo").Value & "")
 
             sItemCode = rs.Fields("ItemCode").Value & ""
 
-            ximg = rs.Fields("ImgFile").Value & ""
+            sImgFile = rs.Fields("ImgFile").Value & ""
 
             ' Buttons are placed by ItemNo, not by row order. Gaps in the numbering leave blank
             ' buttons in between.
-            x1 = itemno - x2
-            If x1 < 0 Then
-            ElseIf itemno > x3 Then '只允許ItemMax筆資料在一個選項內
+            buttonIndex = itemno - firstItemNo
+            If buttonIndex < 0 Then
+            ElseIf itemno > lastItemNo Then '只允許ItemMax筆資料在一個選項內
                 Me.btnNextPage.Visible = True
                 Me.btnNextPage.Tag = piPage + 1
                 Exit Do
             Else
-                Dim b As Button = Me.mItemButtonList(x1)
+                Dim b As Button = Me.mItemButtonList(buttonIndex)
                 b.Text = rs.Fields("ItemName").Value & ""
                 ' The tag holds the name, and cmdMenuItem looks the dish up by its Text. Dish
                 ' names must therefore be unique within a type, or DispItemInfo shows the first
                 ' match.
                 b.Tag = rs.Fields("ItemName").Value & ""
                 b.Visible = True
-                If ximg.Length > 2 Then
-                    If ximg.Substring(0, 2) = "&H" Then
-                        b.BackColor = TranlateColor(ximg, pTypeColor, False)
+                If sImgFile.Length > 2 Then
+                    If sImgFile.Substring(0, 2) = "&H" Then
+                        b.BackColor = TranlateColor(sImgFile, pTypeColor, False)
                     Else
                         b.BackColor = pTypeColor
                     End If
