@@ -32,8 +32,7 @@ Public Class fmAP103
         ' copied into mCnt.
         Call InitGlobal("AP7.ini", ".")
         Call InitGCNT("")
-        Dim s As String = getIni(gINIFile, "PARAM", "ImgWidth")
-        miImgWidth = Val(s)
+        miImgWidth = Val(getIni(gINIFile, "PARAM", "ImgWidth"))
         ' A missing or non-numeric ImgWidth gives Val = 0, which falls outside 300 to 1024 and so
         ' resets to 640.
         If miImgWidth < 300 Or miImgWidth > 1024 Then
@@ -90,9 +89,9 @@ Public Class fmAP103
     Private Sub DispMENUTYPE()
         On Error GoTo ERR1
 
-        Dim i As Object, remark1 As Object, menuId As Object
+        Dim i As Object, remark As Object, menuId As Object
         Dim rs As ADODB.Recordset
-        Dim cnt As Object
+        Dim typeCount As Object
 
         If Not GetParamValue("MenuID", menuId, Nothing) Then
             menuId = ""
@@ -115,14 +114,14 @@ Public Class fmAP103
         If rs.EOF Then
             Return
         End If
-        cnt = rs.Fields("CountType").Value
-        ' The grid is capped at 35 types. Rows beyond cnt are never displayed.
-        If cnt > TypeMax Then
-            cnt = TypeMax
+        typeCount = rs.Fields("CountType").Value
+        ' The grid is capped at 35 types. Rows beyond typeCount are never displayed.
+        If typeCount > TypeMax Then
+            typeCount = TypeMax
         End If
         ' More than 30 types gives a 7x5 grid of 35 buttons, 25 to 30 gives 5x6, and fewer gives
-        ' 4x6. Each grid has at least cnt buttons.
-        Select Case cnt
+        ' 4x6. Each grid has at least typeCount buttons.
+        Select Case typeCount
             Case Is > ItemMax
                 Call AddButton(7, 5, Me.plMenuType, mTypeButtonList)
             Case Is > 24
@@ -144,18 +143,18 @@ Public Class fmAP103
         i = -1
         Do While Not rs.EOF
             i = i + 1
-            If i >= cnt Then
+            If i >= typeCount Then
                 Exit Do
             End If
 
             Dim b As Button = mTypeButtonList(i)
             b.Tag = rs.Fields("TypeNo").Value
             b.Text = rs.Fields("TypeName").Value
-            remark1 = rs.Fields("Remark").Value
+            remark = rs.Fields("Remark").Value
             ' A remark starting with "&H" is read as the button colour. Any other remark leaves
             ' the default from AddButton.
-            If Strings.Left(remark1, 2) = "&H" Then
-                b.BackColor = TranlateColor(remark1, System.Drawing.Color.Cyan, False)
+            If Strings.Left(remark, 2) = "&H" Then
+                b.BackColor = TranlateColor(remark, System.Drawing.Color.Cyan, False)
             End If
             rs.MoveNext()
         Loop
@@ -177,7 +176,7 @@ ERR1:
         Dim b As Button = TryCast(sender, Button)
         ' Appending "" turns a Nothing Tag into "", so buttons without a type are ignored.
         Dim sTypeNo As Object = b.Tag & ""
-        Dim label1 As Object = b.Text
+        Dim typeName As Object = b.Text
         Dim MenuTypeColor As Color = b.BackColor
 
         If sTypeNo = "" Then
@@ -195,7 +194,7 @@ ERR1:
         Me.btnPrevPage.BackColor = MenuTypeColor
 
         Me.tabMenuType.Tag = sTypeNo
-        Me.tabMenuType.Text = label1
+        Me.tabMenuType.Text = typeName
         Me.tabMenuType.Visible = True
 
         Exit Sub
@@ -293,8 +292,7 @@ ERR1:
         On Error GoTo ERR1
 
         Dim b As Button = TryCast(sender, Button)
-        Dim label1 As String = b.Text
-        Me.DispItemInfo(Me.msTypeNo, label1)
+        Me.DispItemInfo(Me.msTypeNo, b.Text)
 
         Return
 ERR1:
@@ -398,8 +396,6 @@ ERR1:
     Private Sub InitMenuPanel()
         Dim spacing As Integer = 5, totalmenuHeight As Integer
         Dim spaceInBetween As Integer = 5
-
-        Dim old11 As String = ""
 
         Dim menuTypeNumOfRows As Integer = 0, menuItemNumOfRows As Integer = 0, menuNoteNumOfRows As Integer = 0
         Dim menuTypeRowAtTop As Integer = 0, menuItemRowAtTop As Integer = 0
@@ -568,19 +564,20 @@ ERR1:
     Private Sub AddButton(ByVal RowCount As Integer, ByVal ColCount As Integer, ByRef pl As Panel, ByRef pList As List(Of Button))
         Dim x As Integer = 1
 
-        Dim w2 = pl.Width - 4
-        Dim h2 = pl.Height - 4
-        ' For a 570x235 panel with 4 rows and 6 columns, w2 = 566 and w3 = 94 - 2 = 92, while h2 =
-        ' 231 and h3 = 57 - 2 = 55. That leaves a 2-pixel gap between buttons.
-        Dim w3 As Integer = Int(w2 / ColCount) - 2
-        Dim h3 As Integer = Int(h2 / RowCount) - 2
+        Dim innerWidth = pl.Width - 4
+        Dim innerHeight = pl.Height - 4
+        ' For a 570x235 panel with 4 rows and 6 columns, innerWidth = 566 and buttonWidth = 94 - 2 =
+        ' 92, while innerHeight = 231 and buttonHeight = 57 - 2 = 55. That leaves a 2-pixel gap
+        ' between buttons.
+        Dim buttonWidth As Integer = Int(innerWidth / ColCount) - 2
+        Dim buttonHeight As Integer = Int(innerHeight / RowCount) - 2
         For r As Integer = 1 To RowCount
             For c As Integer = 1 To ColCount
                 Dim b As Button = New Button
-                b.Width = w3
-                b.Height = h3
-                b.Left = 4 + (c - 1) * (w3 + 2)
-                b.Top = 4 + (r - 1) * (h3 + 2)
+                b.Width = buttonWidth
+                b.Height = buttonHeight
+                b.Left = 4 + (c - 1) * (buttonWidth + 2)
+                b.Top = 4 + (r - 1) * (buttonHeight + 2)
                 b.FlatStyle = FlatStyle.Standard
                 b.BackColor = Color.PaleGreen
                 pl.Controls.Add(b)
