@@ -251,11 +251,10 @@ Module bmADODB
     Public Function ConnectADO(ByVal psCntStr As String, ByRef pCnt As ADODB.Connection, Optional ByVal pvTimeOut As Integer = 10)
         ConnectADO = False
         pCnt = New FitsConnection
-        Dim vTimeOut As Object = pvTimeOut
 
         Try
             pCnt.ConnectionString = psCntStr
-            pCnt.ConnectionTimeout = vTimeOut
+            pCnt.ConnectionTimeout = pvTimeOut
             pCnt.CommandTimeout = 30
             pCnt.Open()
             ConnectADO = True
@@ -290,7 +289,6 @@ Module bmADODB
                 End
             End If
             Call SetDBType()
-            InitGCNT = True
             gAPID = "BHQ"
             InitGCNT = True
             Exit Function
@@ -381,17 +379,17 @@ Module bmADODB
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function InitMsgDB() As Boolean
-        Dim MSG0, DS
+        Dim MsgFile, DS
         Dim MSG As String
 
         'Get Message DB File Name from INI File
-        MSG0 = getIni(gINIFile, "PARAM", "IDMSG")
-        If MSG0 = "" Then MSG0 = "IDMSG.MDB"
-        MSG0 = My.Application.Info.DirectoryPath & "\" & MSG0
+        MsgFile = getIni(gINIFile, "PARAM", "IDMSG")
+        If MsgFile = "" Then MsgFile = "IDMSG.MDB"
+        MsgFile = My.Application.Info.DirectoryPath & "\" & MsgFile
 
         MSG = ""
-        If Not FileExists(MSG0) Then
-            MSG = _T("無法開啟訊息檔", "") & ":" & MSG0
+        If Not FileExists(MsgFile) Then
+            MSG = _T("無法開啟訊息檔", "") & ":" & MsgFile
             MsgBox(MSG, MsgBoxStyle.Information)
             InitMsgDB = False
             Exit Function
@@ -400,7 +398,7 @@ Module bmADODB
 
         Try
             cnMsgDB = New ADODB.Connection
-            DS = "Provider=Microsoft.Jet.OLEDB.4.0;" & "data source=" & MSG0 & ";"
+            DS = "Provider=Microsoft.Jet.OLEDB.4.0;" & "data source=" & MsgFile & ";"
             cnMsgDB.Open(DS)
 
             spGetMsg = New ADODB.Command
@@ -518,7 +516,7 @@ Module bmADODB
     ''' <remarks></remarks>
     Public Function SetRight(ByVal psProgID As String, ByRef psRetMsg As String, Optional ByVal pForm As System.Windows.Forms.Form = Nothing) As Boolean
         Dim vRight As String, vRs As ADODB.Recordset
-        Dim gGrpAUR As GrpUserRight
+        Dim vGrpRight As GrpUserRight
         Dim vCntStr
         Dim APID As String
 
@@ -562,7 +560,7 @@ Module bmADODB
             Exit Function
         End If
 
-        With gGrpAUR
+        With vGrpRight
             .RFlag = vRs.Fields("RFlag").Value & ""
 
             If .RFlag = "N" Then
@@ -1203,7 +1201,7 @@ Module bmADODB
                                 , ByVal psTableName As String _
                                 , ByVal pRst As ADODB.Recordset _
                                 ) As Boolean
-        Dim sR As String, I As Integer
+        Dim I As Integer
         Dim oRW As StreamWriter, sW As String, J As Integer
         Dim vType As Integer 'ADODB.DataTypeEnum
 

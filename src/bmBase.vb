@@ -216,9 +216,8 @@ L1:
         On Error Resume Next
         Dim L_iRet As Integer
         Dim _strBuilder As New StringBuilder(255)
-        Dim S As String = ""
 
-        L_iRet = GetPrivateProfileString(psSection, psKey, S, _strBuilder, 255, psIniFile)
+        L_iRet = GetPrivateProfileString(psSection, psKey, "", _strBuilder, 255, psIniFile)
         getIni = _strBuilder.ToString
     End Function
 
@@ -561,9 +560,8 @@ L1:
 
     '加密（文字,密码）
     Function Encrypt(ByVal strInput As String, Optional ByVal strKey As String = "ID_KIT") As String
-        Dim i&, intKey&, intLen&
-        intLen = 1
-        For i = intLen To Len(strInput)
+        Dim i&, intKey&
+        For i = 1 To Len(strInput)
             Mid(strInput, i, 1) = Chr(Asc(Mid(strInput, i, 1)) Xor Asc(Mid(strKey, intKey + 1, 1)))
             intKey = ((intKey + 1) Mod Len(strKey))
         Next
@@ -585,31 +583,31 @@ L1:
     Public Sub CCenterForm(ByVal frm As System.Windows.Forms.Form)
         On Error Resume Next
         If (frm Is Nothing) Then Exit Sub
-        Dim i, j, k, l As Integer
+        Dim L_iHeight, L_iLeft, L_iTop, L_iWidth As Integer
 
-        l = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width()
-        i = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height()
+        L_iWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width()
+        L_iHeight = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height()
 
-        k = CInt(Int((i - frm.Size.Height) / 2))
-        j = CInt(Int((l - frm.Size.Width) / 2))
+        L_iTop = CInt(Int((L_iHeight - frm.Size.Height) / 2))
+        L_iLeft = CInt(Int((L_iWidth - frm.Size.Width) / 2))
 
-        frm.Top = k
-        frm.Left = j
+        frm.Top = L_iTop
+        frm.Left = L_iLeft
     End Sub
 
     Public Sub RBottomForm(ByVal frm As System.Windows.Forms.Form)
         On Error Resume Next
         If (frm Is Nothing) Then Exit Sub
-        Dim i, j, k, l As Integer
+        Dim L_iHeight, L_iLeft, L_iTop, L_iWidth As Integer
 
-        l = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width()
-        i = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height()
+        L_iWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width()
+        L_iHeight = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height()
 
-        k = i - frm.Size.Height
-        j = l - frm.Size.Width
+        L_iTop = L_iHeight - frm.Size.Height
+        L_iLeft = L_iWidth - frm.Size.Width
 
-        frm.Top = k
-        frm.Left = j
+        frm.Top = L_iTop
+        frm.Left = L_iLeft
     End Sub
 
     '========================================================================
@@ -766,9 +764,6 @@ L1:
             DecryptPWD = ""
             Exit Function
         End If
-
-        Dim L_iLen
-        L_iLen = Len(psPWD) Mod 4
 
         Dim L_sTail, L_sHex
 
