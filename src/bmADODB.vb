@@ -1300,28 +1300,28 @@ Module bmADODB
         Try
             wt1 = New StreamWriter(psFileName, pbAppendMode, System.Text.Encoding.Default)
 
-            Dim recCount As Object, olP As Object
+            Dim recCount As Object, varCol As Object
             Dim varValue
             Dim varType
             Dim vstr As String
-            Dim varRNO As Integer
+            Dim varFirstCol As Integer
 
             recCount = 0
-            olP = 0
+            varCol = 0
             vstr = ""
-            varRNO = 0
+            varFirstCol = 0
 
             If UCase(pRST.Fields(0).Name) = "RNO" Then
-                varRNO = 1
+                varFirstCol = 1
             Else
-                varRNO = 0
+                varFirstCol = 0
             End If
 
-            For olP = varRNO To pRST.Fields.Count - 1 Step 1
-                If olP = varRNO Then
-                    vstr = pRST.Fields(olP).Name & ""
+            For varCol = varFirstCol To pRST.Fields.Count - 1 Step 1
+                If varCol = varFirstCol Then
+                    vstr = pRST.Fields(varCol).Name & ""
                 Else
-                    vstr = vstr & "," & pRST.Fields(olP).Name & ""
+                    vstr = vstr & "," & pRST.Fields(varCol).Name & ""
                 End If
             Next
 
@@ -1329,9 +1329,9 @@ Module bmADODB
 
             While Not pRST.EOF
                 recCount = recCount + 1
-                For olP = varRNO To pRST.Fields.Count - 1 Step 1
-                    varValue = pRST.Fields(olP).Value & ""
-                    varType = pRST.Fields(olP).Type
+                For varCol = varFirstCol To pRST.Fields.Count - 1 Step 1
+                    varValue = pRST.Fields(varCol).Value & ""
+                    varType = pRST.Fields(varCol).Type
 
                     Select Case varType
                       'Alphabet, change into string with quot
@@ -1386,7 +1386,7 @@ Module bmADODB
 
                     End Select
 
-                    If olP = varRNO Then
+                    If varCol = varFirstCol Then
                         vstr = varValue & ""
                     Else
                         vstr = vstr & "," & varValue & ""
@@ -1433,13 +1433,12 @@ Module bmADODB
         pvErrCount = 0          'count for failure result from connection.Execute
         pvRecCount = 0          'count for record dat of the text file which has successfully read out.
 
-        Dim varRead As Object
-        Dim varRead2 As Object
+        Dim varHead As Object
+        Dim varValues As Object
         Dim varIndex As Integer
-        Dim sW2 As String = ""
-        Dim sW As String = ""
-        Dim sSQL As String = ""
-        Dim str1 As String = ""
+        Dim sLine As String = ""
+        Dim sFields As String = ""
+        Dim sValues As String = ""
         Dim varIndex2 As Integer = 0
         Dim sMsg As String
 
@@ -1451,52 +1450,52 @@ Module bmADODB
             oRD = New StreamReader(psFileName, System.Text.Encoding.Default)
 
 
-            sW2 = oRD.ReadLine()
+            sLine = oRD.ReadLine()
             'sjNo, retkind, retno, whno1, Rtnrat
-            varRead = Split(sW2, ",")        'read out first line data, the variable is array data type
-            For varIndex = 0 To UBound(varRead)
+            varHead = Split(sLine, ",")        'read out first line data, the variable is array data type
+            For varIndex = 0 To UBound(varHead)
                 If varIndex = 0 Then
-                    sW = UnQuot(varRead(0)) 'Remove quot in field name
+                    sFields = UnQuot(varHead(0)) 'Remove quot in field name
                 Else
-                    sW = sW & "," & UnQuot(varRead(varIndex))
+                    sFields = sFields & "," & UnQuot(varHead(varIndex))
                 End If
             Next
             sMsg = ""
 
             While Not oRD.EndOfStream
                 pvRecCount = pvRecCount + 1
-                sW2 = oRD.ReadLine()
-                varRead2 = Split(sW2, ",")      'When Read out data from the second line data
-                If UBound(varRead2) <> UBound(varRead) Then
-                    sMsg = _T("行號:", "") & pvRecCount & _T("欄位數不符,", "") & sW2
+                sLine = oRD.ReadLine()
+                varValues = Split(sLine, ",")      'When Read out data from the second line data
+                If UBound(varValues) <> UBound(varHead) Then
+                    sMsg = _T("行號:", "") & pvRecCount & _T("欄位數不符,", "") & sLine
                     WriteLog(sMsg)
                     pvErrCount = pvErrCount + 1                     'count for Err data
                     Continue While                                  'continue for reading next record
                 End If
-                For varIndex2 = 0 To UBound(varRead2)
-                    If Len(varRead2(varIndex2)) < 1 Then
-                        varRead2(varIndex2) = "NULL"
+                For varIndex2 = 0 To UBound(varValues)
+                    If Len(varValues(varIndex2)) < 1 Then
+                        varValues(varIndex2) = "NULL"
                     End If
-                    If (Left(varRead2(varIndex2), 1) = "#") Then
-                        varRead2(varIndex2) = Replace(varRead2(varIndex2), "#", "'")
+                    If (Left(varValues(varIndex2), 1) = "#") Then
+                        varValues(varIndex2) = Replace(varValues(varIndex2), "#", "'")
                     End If
 
                     If varIndex2 = 0 Then
-                        str1 = varRead2(0)
+                        sValues = varValues(0)
                     Else
-                        str1 = str1 & "," & varRead2(varIndex2)
+                        sValues = sValues & "," & varValues(varIndex2)
                     End If
-                Next 'varRead2Index
+                Next 'varIndex2
 
 
                 vSQL = "INSERT INTO " & psTable _
-                     & " ( " & sW & " )  Values ( " & str1 & " ) "
+                     & " ( " & sFields & " )  Values ( " & sValues & " ) "
 
                 Try
                     'Insert data from crtable
                     pCnt.Execute(vSQL)
                 Catch ex As Exception
-                    WriteLog(sW2)
+                    WriteLog(sLine)
                     WriteLog(vSQL)
                     If ex.Message <> "" Then WriteLog(ex.Message)
                     pvErrCount = pvErrCount + 1                        'A failure data number 
