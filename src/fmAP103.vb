@@ -835,16 +835,16 @@ ERR1:
 
         If d.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             imageFile = d.FileName
-            Dim i As Image, ws As Integer, hs As Integer, b As Bitmap, outFile As String, imgFormat As System.Drawing.Imaging.ImageFormat
+            Dim img As Image, ws As Integer, hs As Integer, b As Bitmap, outFile As String, imgFormat As System.Drawing.Imaging.ImageFormat
             Dim mi As MENUITEM
-            i = LoadImageFromFile(imageFile)
+            img = LoadImageFromFile(imageFile)
             If Me.picImage.Image IsNot Nothing Then Me.picImage.Image.Dispose()
-            Me.picImage.Image = i
-            imgFormat = i.RawFormat
+            Me.picImage.Image = img
+            imgFormat = img.RawFormat
             ws = miImgWidth
             ' Keeps the aspect ratio. A 1280x960 source at width 640 gives a height of 480.
-            hs = ws / i.Width * i.Height
-            b = New Bitmap(i, ws, hs)
+            hs = ws / img.Width * img.Height
+            b = New Bitmap(img, ws, hs)
             ' The file is named from the code box on this tab, trimmed, with a .jpg extension. It
             ' keeps the source's RawFormat, which the dialog filter limits to .jpg files.
             outFile = AddBackslash(Me.txtImageDir.Text, IO.Path.DirectorySeparatorChar) & Trim(Me.txtItemCode2.Text) & ".jpg"
